@@ -1,0 +1,67 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmBuscarDespachantes
+    Inherits System.Windows.Forms.Form
+
+    'Form reemplaza a Dispose para limpiar la lista de componentes.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Requerido por el Diseñador de Windows Forms
+    Private components As System.ComponentModel.IContainer
+
+    'NOTA: el Diseñador de Windows Forms necesita el siguiente procedimiento
+    'Se puede modificar usando el Diseñador de Windows Forms.  
+    'No lo modifique con el editor de código.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.dtagridDespachantes = New System.Windows.Forms.DataGridView
+        Me.btnAceptar = New System.Windows.Forms.Button
+        CType(Me.dtagridDespachantes, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'dtagridDespachantes
+        '
+        Me.dtagridDespachantes.AllowUserToAddRows = False
+        Me.dtagridDespachantes.AllowUserToDeleteRows = False
+        Me.dtagridDespachantes.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dtagridDespachantes.Location = New System.Drawing.Point(12, 42)
+        Me.dtagridDespachantes.MultiSelect = False
+        Me.dtagridDespachantes.Name = "dtagridDespachantes"
+        Me.dtagridDespachantes.ReadOnly = True
+        Me.dtagridDespachantes.Size = New System.Drawing.Size(268, 212)
+        Me.dtagridDespachantes.TabIndex = 0
+        '
+        'btnAceptar
+        '
+        Me.btnAceptar.Location = New System.Drawing.Point(112, 262)
+        Me.btnAceptar.Name = "btnAceptar"
+        Me.btnAceptar.Size = New System.Drawing.Size(75, 23)
+        Me.btnAceptar.TabIndex = 1
+        Me.btnAceptar.Text = "Aceptar"
+        Me.btnAceptar.UseVisualStyleBackColor = True
+        '
+        'frmBuscarDespachantes
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(292, 288)
+        Me.Controls.Add(Me.btnAceptar)
+        Me.Controls.Add(Me.dtagridDespachantes)
+        Me.Name = "frmBuscarDespachantes"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Busqueda"
+        CType(Me.dtagridDespachantes, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents dtagridDespachantes As System.Windows.Forms.DataGridView
+    Friend WithEvents btnAceptar As System.Windows.Forms.Button
+End Class

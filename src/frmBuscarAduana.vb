@@ -26,6 +26,8 @@ Public Class frmBuscarAduana
         If dtagridAduanas.SelectedRows.Count > 0 Then
             frmGeneracionINI.Instancia.txtAduana.Text = CStr(dtagridAduanas.SelectedRows(0).Cells(0).Value)
         End If
-        Me.Close()
+        ' The grid still handles the double-click after this handler returns, so the window closes
+        ' once it has done so.
+        BeginInvoke(New MethodInvoker(AddressOf Close))
     End Sub
 End Class

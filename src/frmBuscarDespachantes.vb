@@ -21,6 +21,8 @@ Public Class frmBuscarDespachantes
         If dtagridDespachantes.SelectedRows.Count > 0 Then
             frmGeneracionINI.Instancia.txtCUITDespachante.Text = CStr(dtagridDespachantes.SelectedRows(0).Cells(0).Value)
         End If
-        Me.Close()
+        ' The grid still handles the double-click after this handler returns, so the window closes
+        ' once it has done so.
+        BeginInvoke(New MethodInvoker(AddressOf Close))
     End Sub
 End Class

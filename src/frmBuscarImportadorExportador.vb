@@ -26,6 +26,8 @@ Public Class frmBuscarImportadorExportador
         If dtagridImportadorExportador.SelectedRows.Count > 0 Then
             frmGeneracionINI.Instancia.txtCUITImportadorExportador.Text = CStr(dtagridImportadorExportador.SelectedRows(0).Cells(0).Value)
         End If
-        Close()
+        ' The grid still handles the double-click after this handler returns, so the window closes
+        ' once it has done so.
+        BeginInvoke(New MethodInvoker(AddressOf Close))
     End Sub
 End Class

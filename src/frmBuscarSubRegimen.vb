@@ -23,6 +23,8 @@ Public Class frmBuscarSubRegimen
         If dtagridSubRegimen.SelectedRows.Count > 0 Then
             frmGeneracionINI.Instancia.txtSubRegimen.Text = CStr(dtagridSubRegimen.SelectedRows(0).Cells(0).Value)
         End If
-        Close()
+        ' The grid still handles the double-click after this handler returns, so the window closes
+        ' once it has done so.
+        BeginInvoke(New MethodInvoker(AddressOf Close))
     End Sub
 End Class

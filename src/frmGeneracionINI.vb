@@ -85,6 +85,7 @@ Public Class frmGeneracionINI
                 Escritor.GuardarArchivo()
             Else
                 MsgBox("No se encontro el despacho " & Sistema.Instancia.Despacho)
+                Return
             End If
 
             MsgBox("Se regeneró correctamente el despacho: " & Sistema.Instancia.Despacho)

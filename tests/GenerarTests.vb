@@ -165,14 +165,19 @@ NART=0002
     End Sub
 
     <Theory>
-    <InlineData("T-RECHAZO", "", "30222222223", "El CUIT del Despachante no es valido")>
-    <InlineData("T-RECHAZO", "20111111112", "3022X", "El CUIT del Importador/Exportador no es valido")>
-    <InlineData("T-NOESTA", "20111111112", "30222222223", "No se encontro el despacho T-NOESTA")>
-    Public Sub GenerarRechazadoLoDiceYNoEscribeElArchivo(ByVal Despacho As String, ByVal Despachante As String, ByVal Importador As String, ByVal Mensaje As String)
+    <InlineData("T-RECHAZO", "", "30222222223", "", "El CUIT del Despachante no es valido")>
+    <InlineData("T-RECHAZO", "20111111112", "3022X", "", "El CUIT del Importador/Exportador no es valido")>
+    <InlineData("T-NOESTA", "20111111112", "30222222223", "", "No se encontro el despacho T-NOESTA")>
+    <InlineData("T-RECHAZO", "20111111112", "30222222223", "no-existe", Nothing)>
+    Public Sub GenerarRechazadoLoDiceYNoEscribeElArchivo(ByVal Despacho As String, ByVal Despachante As String, ByVal Importador As String, ByVal Carpeta As String, ByVal Mensaje As String)
         Datos.BorrarDespacho(Despacho)
         If Despacho <> "T-NOESTA" Then Datos.InsertarCaratula(Despacho, "EC01")
-        Dim Ruta As String = Path.Combine(Path.GetTempPath(), Despacho & ".txt")
-        File.Delete(Ruta)
+        Dim Ruta As String = Path.Combine(Path.GetTempPath(), Carpeta, Despacho & ".txt")
+        If File.Exists(Ruta) Then File.Delete(Ruta)
+        If Mensaje Is Nothing Then
+            ' Any failure, here an output folder that is not there, is shown with its own message.
+            Mensaje = Assert.ThrowsAny(Of IOException)(Function() New StreamWriter(Ruta)).Message
+        End If
 
         Dim Vista As Pantalla = InicioTests.Iniciar(New String() {Despacho}, Nothing,
                                                     Sub(Ventana, Pantalla)

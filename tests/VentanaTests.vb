@@ -74,16 +74,26 @@ Public Class VentanaTests
         Assert.Equal({"T-2", "T-1", "T-1"}, Copiados)
     End Sub
 
+    Private Shared Sub Xdotool(ByVal Argumentos As String)
+        Dim Inicio As New ProcessStartInfo("timeout", "20 xdotool " & Argumentos)
+        Inicio.UseShellExecute = False
+        Inicio.RedirectStandardOutput = True
+        Using Orden As Process = Process.Start(Inicio)
+            Orden.StandardOutput.ReadToEnd()
+            Orden.WaitForExit()
+        End Using
+    End Sub
+
     <Fact>
     Public Sub EscapeCierraElPrograma()
         Datos.InsertarCaratula("T-ESCAPE", "EC01")
 
         Using Programa As Process = Process.Start("mono", """" & GetType(Sistema).Assembly.Location & """ T-ESCAPE")
             Try
-                Process.Start("timeout", "20 xdotool search --sync --name ""Regenerar Transferencia""").WaitForExit()
+                Xdotool("search --sync --name ""Regenerar Transferencia""")
                 Dim Limite As Date = Now.AddSeconds(20)
                 Do
-                    Process.Start("xdotool", "key Escape").WaitForExit()
+                    Xdotool("key Escape")
                 Loop Until Programa.WaitForExit(500) OrElse Now > Limite
 
                 Assert.True(Programa.HasExited)

@@ -50,8 +50,6 @@ Module Servidor
                         Enviar(Red, Ejecutar(Postgres, Encoding.Unicode.GetString(Mensaje, Desde, Mensaje.Length - Desde), New List(Of NpgsqlParameter)))
                     Case 3 ' RPC
                         Enviar(Red, EjecutarRpc(Postgres, Mensaje))
-                    Case 6 ' attention
-                        Enviar(Red, Hecho(&H20, 0, 0))
                 End Select
             Loop
         Catch ex As IOException
@@ -229,10 +227,8 @@ Module Servidor
                     w.Write(If(Lector.RecordsAffected >= 0, Hecho(&H10, 0, Lector.RecordsAffected), Hecho(0, 0, 0)))
                 End Using
             End Using
-        Catch ex As NpgsqlException
+        Catch ex As Exception
             Return Fallo(If(TypeOf ex Is PostgresException, DirectCast(ex, PostgresException).MessageText, ex.Message))
-        Catch ex As InvalidOperationException
-            Return Fallo(ex.Message)
         End Try
         Return Salida.ToArray()
     End Function

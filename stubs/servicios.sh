@@ -24,7 +24,7 @@ for base in HISTORIAL PERSONAL; do
 done
 
 if ! (exec 3<>"/dev/tcp/127.0.0.1/$TDS_PUERTO") 2>/dev/null; then
-    dotnet build "$raiz/stubs/SqlServer/SqlServer.vbproj" -v q -nologo >/dev/null
+    dotnet build "$raiz/stubs/SqlServer/SqlServer.vbproj" -v q -nologo -clp:ErrorsOnly
     nohup dotnet "$raiz/stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll" >"$datos/tds.log" 2>&1 &
     for _ in $(seq 50); do (exec 3<>"/dev/tcp/127.0.0.1/$TDS_PUERTO") 2>/dev/null && break; sleep 0.2; done
 fi

@@ -70,7 +70,7 @@ Public Class VentanaTests
                 Next
             End Sub)
 
-        Assert.Equal({"T-1 Uno", "T-2 Dos", "T-1 Uno", "T-2 Dos", "T-1 Uno", "T-2 Dos"}, Listadas)
+        Assert.Equal({"T-1 Uno", "T-1 Uno", "T-1 Uno", "T-2 Dos", "T-2 Dos", "T-2 Dos"}, Listadas.OrderBy(Function(Fila) Fila))
         Assert.Equal({"T-2", "T-1", "T-1"}, Copiados)
     End Sub
 

@@ -52,7 +52,8 @@ Module Servidor
                         Enviar(Red, EjecutarRpc(Postgres, Mensaje))
                 End Select
             Loop
-        Catch ex As IOException
+        Catch ex As Exception
+            ' The client has gone, or sent what this stand-in does not serve: its connection ends.
         Finally
             If Postgres IsNot Nothing Then Postgres.Dispose()
             Cliente.Close()

@@ -180,7 +180,7 @@ NART=0002
         End If
 
         Dim Vista As Pantalla = InicioTests.Iniciar(New String() {Despacho}, Nothing,
-                                                    Sub(Ventana, Pantalla)
+                                                    Sub(Ventana, Observador)
                                                         Ventana.txtRuta.Text = Ruta
                                                         Ventana.txtCUITDespachante.Text = Despachante
                                                         Ventana.txtCUITImportadorExportador.Text = Importador

@@ -36,6 +36,8 @@ Public Class InicioTests
             Global.RegenerarTxtMaria.Main.Main(Argumentos)
         Finally
             Vista.Dispose()
+            ' Main's window, shown or not, is disposed here rather than by a finalizer at unload.
+            frmGeneracionINI.Instancia.Dispose()
             If Archivo IsNot Nothing Then
                 Environment.SetEnvironmentVariable("DAMNET_CONFIG", Anterior)
                 File.Delete(Archivo)

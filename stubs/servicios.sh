@@ -1,7 +1,8 @@
 # Brings up what the program needs from stubs/, for ./iniciar and tests/run, which source it:
 # PostgreSQL (Debian's) with the HISTORIAL and PERSONAL databases made from src/sql where they are
 # missing, the SQL Server stand-in in front of it, and the DamNet settings that name both catalogs
-# (DAMNET_CONFIG, unless it is already set). Settings: PG_PUERTO, TDS_PUERTO, REGENERAR_DATOS.
+# (DAMNET_CONFIG, unless it is already set). Settings: PG_PUERTO, TDS_PUERTO, REGENERAR_DATOS (the
+# folder of PostgreSQL's data, the logs and tds.pid, the id of the stand-in when it starts it here).
 raiz=$(cd "$(dirname "${BASH_SOURCE[0]}")/.." && pwd)
 PG_PUERTO=${PG_PUERTO:-54330}
 export TDS_PUERTO=${TDS_PUERTO:-14330}
@@ -26,6 +27,7 @@ done
 if ! (exec 3<>"/dev/tcp/127.0.0.1/$TDS_PUERTO") 2>/dev/null; then
     dotnet build "$raiz/stubs/SqlServer/SqlServer.vbproj" -v q -nologo -clp:ErrorsOnly
     nohup dotnet "$raiz/stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll" >"$datos/tds.log" 2>&1 &
+    echo $! >"$datos/tds.pid"
     for _ in $(seq 50); do (exec 3<>"/dev/tcp/127.0.0.1/$TDS_PUERTO") 2>/dev/null && break; sleep 0.2; done
 fi
 

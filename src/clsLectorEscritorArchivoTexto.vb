@@ -36,12 +36,13 @@ Public Class clsLectorEscritorArchivoTexto
 
     ''' <summary>
     ''' Only the requested streams are opened. The other stays Nothing, and calling its methods
-    ''' throws NullReferenceException. Opening for writing truncates an existing file.
+    ''' throws NullReferenceException. Opening for writing truncates an existing file. The reader
+    ''' lets the writer open the same file.
     ''' </summary>
     Public Sub New(ByVal RutaArchivo As String, ByVal Lectura As Boolean, ByVal Escritura As Boolean)
         Me.RutaArchivo = RutaArchivo
         If Lectura Then
-            Lector = New StreamReader(RutaArchivo)
+            Lector = New StreamReader(New FileStream(RutaArchivo, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
         End If
         If Escritura Then
             Escritor = New StreamWriter(RutaArchivo)

@@ -2,7 +2,8 @@ Imports System.Data.SqlClient
 
 ''' <summary>
 ''' Wraps one SqlConnection that each query opens and closes again, so no connection stays open
-''' between calls. Results land in DataSet, with nulls in the first table already replaced.
+''' between calls. Results land in DataSet, with the nulls of the first table's text and number
+''' columns already replaced.
 ''' </summary>
 Public Class clsSQL
 #Region "Atributos"
@@ -85,7 +86,7 @@ Public Class clsSQL
         Connection = New SqlConnection
         ' Integrated Security logs in with the Windows account running the program, so no user or
         ' password is needed.
-        Me.ConnectionString = "Data Source=" & DataSource & ";Initial Catalog=" & NombreBase & ";Integrated Security=True"
+        Me.ConnectionString = (New SqlConnectionStringBuilder With {.DataSource = DataSource, .InitialCatalog = NombreBase, .IntegratedSecurity = True}).ConnectionString
         Me.Connection.ConnectionString = Me.ConnectionString
         Me.Connection = Me.Connection
         Try
@@ -102,7 +103,7 @@ Public Class clsSQL
     ''' </summary>
     Public Sub New(ByVal DataSource As String, ByVal NombreBase As String, ByVal Usuario As String, ByVal Contraseña As String)
         Connection = New SqlConnection
-        Me.ConnectionString = "Data Source=" & DataSource & ";Initial Catalog=" & NombreBase & ";User ID = " & Usuario & ";Password=" & Contraseña & ";"
+        Me.ConnectionString = (New SqlConnectionStringBuilder With {.DataSource = DataSource, .InitialCatalog = NombreBase, .UserID = Usuario, .Password = Contraseña}).ConnectionString
         Me.Connection.ConnectionString = Me.ConnectionString
         Me.Connection = Me.Connection
         Try
@@ -143,12 +144,15 @@ Public Class clsSQL
     ''' </summary>
     Public Sub EjecutarQuery(ByVal Query As String)
         Me.AbrirConexion()
-        Me.DataAdapter = New SqlDataAdapter(Query, Me.Connection)
-        Me.DataSet = New DataSet
-        Me.DataAdapter.Fill(Me.DataSet)
-        ' Only Tables(0) is cleaned. Any further result sets still hold DBNull.
-        Me.SacarNulosDataSet(Me.DataSet)
-        Me.CerrarConexion()
+        Try
+            Me.DataAdapter = New SqlDataAdapter(Query, Me.Connection)
+            Me.DataSet = New DataSet
+            Me.DataAdapter.Fill(Me.DataSet)
+            ' Only Tables(0) is cleaned. Any further result sets still hold DBNull.
+            Me.SacarNulosDataSet(Me.DataSet)
+        Finally
+            Me.CerrarConexion()
+        End Try
     End Sub
 
     ''' <summary>
@@ -174,6 +178,8 @@ Public Class clsSQL
         For Each p As clsParametro In Me.Parametros
             If p.Nombre = Nombre Then
                 Me.Parametros.Remove(Contador)
+                ' The items after it have moved down one place.
+                Contador -= 1
             End If
             Contador += 1
         Next
@@ -197,19 +203,22 @@ Public Class clsSQL
     ''' </summary>
     Public Sub LlamarStoredProcedure(ByVal NombreStoredProcedure As String)
         Me.AbrirConexion()
-        Me.Command = New SqlCommand(NombreStoredProcedure, Me.Connection)
-        Me.Command.CommandType = CommandType.StoredProcedure
-        For Each p As clsParametro In Me.Parametros
-            Me.Command.Parameters.AddWithValue(p.Nombre, p.Valor)
-            ' Direction can only be set once the parameter exists, so it is looked up by name
-            ' right after being added.
-            Me.Command.Parameters.Item(p.Nombre).Direction = p.Direccion
-        Next
-        Me.DataAdapter = New SqlDataAdapter(Me.Command)
-        Me.DataSet = New DataSet
-        Me.DataAdapter.Fill(Me.DataSet)
-        Me.SacarNulosDataSet(Me.DataSet)
-        Me.CerrarConexion()
+        Try
+            Me.Command = New SqlCommand(NombreStoredProcedure, Me.Connection)
+            Me.Command.CommandType = CommandType.StoredProcedure
+            For Each p As clsParametro In Me.Parametros
+                Me.Command.Parameters.AddWithValue(p.Nombre, p.Valor)
+                ' Direction can only be set once the parameter exists, so it is looked up by name
+                ' right after being added.
+                Me.Command.Parameters.Item(p.Nombre).Direction = p.Direccion
+            Next
+            Me.DataAdapter = New SqlDataAdapter(Me.Command)
+            Me.DataSet = New DataSet
+            Me.DataAdapter.Fill(Me.DataSet)
+            Me.SacarNulosDataSet(Me.DataSet)
+        Finally
+            Me.CerrarConexion()
+        End Try
     End Sub
 
     ''' <summary>
@@ -218,27 +227,32 @@ Public Class clsSQL
     ''' </summary>
     Public Sub LlamarStoredProcedure(ByVal NombreStoredProcedure As String, ByVal NombresParametros As Collection, ByVal ValoresParametros As Collection, ByVal TiposParametros As Collection)
         Me.AbrirConexion()
-        Me.Command = New SqlCommand(NombreStoredProcedure, Me.Connection)
-        Me.Command.CommandType = CommandType.StoredProcedure
-        For i As Integer = 1 To NombresParametros.Count
-            ' A value of Nothing or "" is sent as DBNull. IIf evaluates both branches, so
-            ' ValoresParametros(i) is read either way.
-            Me.Command.Parameters.Add(NombresParametros.Item(i), SqlDbType.NVarChar).Value = IIf(String.IsNullOrEmpty(ValoresParametros(i)), DBNull.Value, ValoresParametros(i))
-            ' Only "OUT" gives an output parameter. "IN" and any other text give an input
-            ' parameter.
-            If TiposParametros(i) = "IN" Then
-                Me.Command.Parameters.Item(NombresParametros.Item(i)).Direction = ParameterDirection.Input
-            ElseIf TiposParametros(i) = "OUT" Then
-                Me.Command.Parameters.Item(NombresParametros.Item(i)).Direction = ParameterDirection.Output
-            Else
-                Me.Command.Parameters.Item(NombresParametros.Item(i)).Direction = ParameterDirection.Input
-            End If
-        Next
-        Me.DataAdapter = New SqlDataAdapter(Me.Command)
-        Me.DataSet = New DataSet
-        Me.DataAdapter.Fill(Me.DataSet)
-        Me.SacarNulosDataSet(Me.DataSet)
-        Me.CerrarConexion()
+        Try
+            Me.Command = New SqlCommand(NombreStoredProcedure, Me.Connection)
+            Me.Command.CommandType = CommandType.StoredProcedure
+            For i As Integer = 1 To NombresParametros.Count
+                ' A value of Nothing or "" is sent as DBNull. IIf evaluates both branches, so
+                ' ValoresParametros(i) is read either way.
+                Me.Command.Parameters.Add(NombresParametros.Item(i), SqlDbType.NVarChar).Value = IIf(String.IsNullOrEmpty(ValoresParametros(i)), DBNull.Value, ValoresParametros(i))
+                ' Only "OUT" gives an output parameter. "IN" and any other text give an input
+                ' parameter.
+                If TiposParametros(i) = "IN" Then
+                    Me.Command.Parameters.Item(NombresParametros.Item(i)).Direction = ParameterDirection.Input
+                ElseIf TiposParametros(i) = "OUT" Then
+                    Me.Command.Parameters.Item(NombresParametros.Item(i)).Direction = ParameterDirection.Output
+                    ' An output parameter needs a size; -1 takes a value of any length.
+                    Me.Command.Parameters.Item(NombresParametros.Item(i)).Size = -1
+                Else
+                    Me.Command.Parameters.Item(NombresParametros.Item(i)).Direction = ParameterDirection.Input
+                End If
+            Next
+            Me.DataAdapter = New SqlDataAdapter(Me.Command)
+            Me.DataSet = New DataSet
+            Me.DataAdapter.Fill(Me.DataSet)
+            Me.SacarNulosDataSet(Me.DataSet)
+        Finally
+            Me.CerrarConexion()
+        End Try
     End Sub
 
     ''' <summary>
@@ -291,7 +305,7 @@ Public Class clsSQL
 
     ''' <summary>
     ''' Lets callers read the first table without checking for DBNull. String columns get "" and
-    ''' every other column gets 0.
+    ''' numeric columns 0; any other column, such as a date or a Guid, keeps DBNull.
     ''' </summary>
     Private Sub SacarNulosDataSet(ByRef DataSet1 As DataSet)
         If DataSet1.Tables.Count > 0 Then
@@ -303,8 +317,8 @@ Public Class clsSQL
                         If Columna.DataType.ToString = "System.String" Then
                             ' es string
                             Fila(Columna) = ""
-                        Else
-                            ' no es string
+                        ElseIf Columna.DataType.IsPrimitive Or Columna.DataType Is GetType(Decimal) Then
+                            ' es numero
                             Fila(Columna) = 0
                         End If
                     End If

@@ -33,7 +33,9 @@ Partial Class frmBuscarAduana
         Me.dtagridAduanas.AllowUserToDeleteRows = False
         Me.dtagridAduanas.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.dtagridAduanas.Location = New System.Drawing.Point(31, 12)
+        Me.dtagridAduanas.MultiSelect = False
         Me.dtagridAduanas.Name = "dtagridAduanas"
+        Me.dtagridAduanas.ReadOnly = True
         Me.dtagridAduanas.Size = New System.Drawing.Size(224, 242)
         Me.dtagridAduanas.TabIndex = 0
         '

@@ -33,7 +33,9 @@ Partial Class frmBuscarSubRegimen
         Me.dtagridSubRegimen.AllowUserToDeleteRows = False
         Me.dtagridSubRegimen.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.dtagridSubRegimen.Location = New System.Drawing.Point(12, 12)
+        Me.dtagridSubRegimen.MultiSelect = False
         Me.dtagridSubRegimen.Name = "dtagridSubRegimen"
+        Me.dtagridSubRegimen.ReadOnly = True
         Me.dtagridSubRegimen.Size = New System.Drawing.Size(268, 213)
         Me.dtagridSubRegimen.TabIndex = 0
         '

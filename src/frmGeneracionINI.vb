@@ -426,8 +426,9 @@ Public Class frmGeneracionINI
         Dim DialogoExplorador As New SaveFileDialog
         DialogoExplorador.Title = "Seleccione la ubicación"
         DialogoExplorador.FileName = Sistema.Instancia.Despacho & ".txt"
-        DialogoExplorador.ShowDialog()
-        txtRuta.Text = DialogoExplorador.FileName
+        If DialogoExplorador.ShowDialog() = DialogResult.OK Then
+            txtRuta.Text = DialogoExplorador.FileName
+        End If
         DialogoExplorador.RestoreDirectory = True
     End Sub
 

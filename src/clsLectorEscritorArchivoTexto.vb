@@ -1,5 +1,4 @@
 Imports System.IO
-Imports DamNet
 
 Public Class clsLectorEscritorArchivoTexto
     Private c_RutaArchivo As String

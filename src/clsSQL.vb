@@ -88,7 +88,6 @@ Public Class clsSQL
         ' password is needed.
         Me.ConnectionString = (New SqlConnectionStringBuilder With {.DataSource = DataSource, .InitialCatalog = NombreBase, .IntegratedSecurity = True}).ConnectionString
         Me.Connection.ConnectionString = Me.ConnectionString
-        Me.Connection = Me.Connection
         Try
             Me.AbrirConexion()
             Me.CerrarConexion()
@@ -105,7 +104,6 @@ Public Class clsSQL
         Connection = New SqlConnection
         Me.ConnectionString = (New SqlConnectionStringBuilder With {.DataSource = DataSource, .InitialCatalog = NombreBase, .UserID = Usuario, .Password = Contraseña}).ConnectionString
         Me.Connection.ConnectionString = Me.ConnectionString
-        Me.Connection = Me.Connection
         Try
             Me.AbrirConexion()
             Me.CerrarConexion()
@@ -121,7 +119,6 @@ Public Class clsSQL
         Connection = New SqlConnection
         Me.ConnectionString = ConnectionString
         Me.Connection.ConnectionString = Me.ConnectionString
-        Me.Connection = Me.Connection
         Try
             Me.AbrirConexion()
             Me.CerrarConexion()

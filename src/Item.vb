@@ -103,11 +103,7 @@ Public Class Item
             c_MontoSeguroDivisa = value
         End Set
     End Property
-    ''' <summary>
-    ''' The property name is spelled MontoAjusteIncuirDivisa but its field is
-    ''' c_MontoAjusteIncluirDivisa. Callers must use the property spelling.
-    ''' </summary>
-    Public Property MontoAjusteIncuirDivisa() As CampoDouble
+    Public Property MontoAjusteIncluirDivisa() As CampoDouble
         Get
             Return c_MontoAjusteIncluirDivisa
         End Get
@@ -217,9 +213,9 @@ Public Class Item
         Me.PosicionArancelaria.Nombre = "IESPNCE"
         Me.PosicionArancelaria.Columna = "POSICION_ARANCELARIA"
 
-        Me.MontoAjusteIncuirDivisa = New CampoDouble
-        Me.MontoAjusteIncuirDivisa.Nombre = "MARTAJUINC"
-        Me.MontoAjusteIncuirDivisa.Columna = "AJUSTE_A_INCLUIR"
+        Me.MontoAjusteIncluirDivisa = New CampoDouble
+        Me.MontoAjusteIncluirDivisa.Nombre = "MARTAJUINC"
+        Me.MontoAjusteIncluirDivisa.Columna = "AJUSTE_A_INCLUIR"
 
         Me.MontoSeguroDivisa = New CampoDouble
         Me.MontoSeguroDivisa.Nombre = "MARTASS"

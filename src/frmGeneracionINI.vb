@@ -283,7 +283,7 @@ Public Class frmGeneracionINI
                         ItemsArticulo.UnidadDeclarada.Columna & "," & _
                         ItemsArticulo.EstadoMercaderia.Columna & "," & _
                         ItemsArticulo.PosicionArancelaria.Columna & "," & _
-                        ItemsArticulo.MontoAjusteIncuirDivisa.Columna & "," & _
+                        ItemsArticulo.MontoAjusteIncluirDivisa.Columna & "," & _
                         ItemsArticulo.MontoSeguroDivisa.Columna & "," & _
                         ItemsArticulo.MontoFleteDivisa.Columna & "," & _
                         ItemsArticulo.MontoFobDivisa.Columna & "," & _
@@ -314,7 +314,7 @@ Public Class frmGeneracionINI
             EscribirTexto(ItemsArticulo.UnidadDeclarada.Nombre, fila(ItemsArticulo.UnidadDeclarada.Columna), Escritor)
             EscribirTexto(ItemsArticulo.EstadoMercaderia.Nombre, fila(ItemsArticulo.EstadoMercaderia.Columna), Escritor)
             EscribirTexto(ItemsArticulo.PosicionArancelaria.Nombre, fila(ItemsArticulo.PosicionArancelaria.Columna), Escritor)
-            EscribirNumero(ItemsArticulo.MontoAjusteIncuirDivisa.Nombre, fila(ItemsArticulo.MontoAjusteIncuirDivisa.Columna), Escritor)
+            EscribirNumero(ItemsArticulo.MontoAjusteIncluirDivisa.Nombre, fila(ItemsArticulo.MontoAjusteIncluirDivisa.Columna), Escritor)
             EscribirNumero(ItemsArticulo.MontoSeguroDivisa.Nombre, fila(ItemsArticulo.MontoSeguroDivisa.Columna), Escritor)
             EscribirNumero(ItemsArticulo.MontoFleteDivisa.Nombre, fila(ItemsArticulo.MontoFleteDivisa.Columna), Escritor)
             EscribirNumero(ItemsArticulo.MontoFobDivisa.Nombre, fila(ItemsArticulo.MontoFobDivisa.Columna), Escritor)

@@ -21,32 +21,26 @@ Public Class frmGeneracionINI
     Private Sub btnGenerarINI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGenerarTXT.Click
 
         Try
-            Dim bRes As Boolean
-
-            bRes = Sistema.Instancia.ValidarCuit(txtCUITDespachante.Text)
-            If bRes = False Then
+            If Not Sistema.Instancia.ValidarCuit(txtCUITDespachante.Text) Then
                 MsgBox("El CUIT del Despachante no es valido")
                 Return
             End If
 
-            bRes = Sistema.Instancia.ValidarCuit(txtCUITImportadorExportador.Text)
-            If bRes = False Then
+            If Not Sistema.Instancia.ValidarCuit(txtCUITImportadorExportador.Text) Then
                 MsgBox("El CUIT del Importador/Exportador no es valido")
                 Return
             End If
 
-            Dim ConnectionStringHistorial As String
             Dim NroDespacho As String
             Dim clsSQL As clsSQL
             Dim Caratula As Despacho
             Dim strSQL As String
 
-            ConnectionStringHistorial = Sistema.Instancia.ConnectionStringHistorial
             ' Single quotes are doubled so the number can sit inside the quoted SQL literals. The
             ' escaped value is then passed to every writer method and used in all later queries.
             NroDespacho = Replace(Sistema.Instancia.Despacho, "'", "''")
 
-            clsSQL = New clsSQL(ConnectionStringHistorial)
+            clsSQL = New clsSQL(Sistema.Instancia.ConnectionStringHistorial)
             Caratula = New Despacho
 
             strSQL = "SELECT " & _

@@ -53,11 +53,9 @@ Public Class clsLectorEscritorArchivoTexto
     ''' string at the end.
     ''' </summary>
     Public Function Leer(ByVal Desde As Integer, ByVal CantCaracteres As Integer) As String
-        Dim Buffer As String = ""
         Dim Caracteres(Desde + CantCaracteres - 1) As Char
         Dim Leidos As Integer = Lector.Read(Caracteres, Desde, CantCaracteres)
-        Buffer = New String(Caracteres, Desde, Leidos)
-        Return Buffer
+        Return New String(Caracteres, Desde, Leidos)
     End Function
     Public Function LeerLinea() As String
         Return Lector.ReadLine
